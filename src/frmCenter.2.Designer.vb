@@ -1,0 +1,51 @@
+Partial Class frmCenter
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents btnMinimize As System.Windows.Forms.Button
+    Friend WithEvents lblVPN As System.Windows.Forms.Label
+    Friend WithEvents lblOVPN As System.Windows.Forms.Label
+    Friend WithEvents lblSSH As System.Windows.Forms.Label
+    Friend WithEvents lblWebVPN As System.Windows.Forms.Label
+    Friend WithEvents lblSet As System.Windows.Forms.Label
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents btnSpeed As System.Windows.Forms.Button
+    Friend WithEvents lblSS5 As System.Windows.Forms.Label
+    Friend WithEvents lsvVPN As System.Windows.Forms.ListView
+    Friend WithEvents clmSrvName As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvNote As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSpeed As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvAddr As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lblHome As System.Windows.Forms.Label
+    Public WithEvents lblMsg As System.Windows.Forms.Label
+    Public WithEvents RasDialer As DotRas.RasDialer
+    Friend WithEvents lblHomeNetworkCountry As System.Windows.Forms.Label
+    Friend WithEvents lblHomeNetworkIP As System.Windows.Forms.Label
+    Friend WithEvents lblHomeAccountExpireValue As System.Windows.Forms.Label
+    Friend WithEvents lblHomeAccountTypeValue As System.Windows.Forms.Label
+    Friend WithEvents lblHomeAccountNameValue As System.Windows.Forms.Label
+    Friend WithEvents lblHomeAccountExpire As System.Windows.Forms.Label
+    Friend WithEvents lblHomeAccountType As System.Windows.Forms.Label
+    Friend WithEvents lblHomeAccountName As System.Windows.Forms.Label
+    Friend WithEvents lblHomeNetworkDwnValue As System.Windows.Forms.Label
+    Friend WithEvents lblHomeNetworkUpValue As System.Windows.Forms.Label
+    Friend WithEvents lblHomeNetworkDwn As System.Windows.Forms.Label
+    Friend WithEvents lblHomeNetworkUp As System.Windows.Forms.Label
+    Friend WithEvents pnlHome As System.Windows.Forms.Panel
+    Friend WithEvents pnlVPN As System.Windows.Forms.Panel
+    Friend WithEvents cbxRedial As System.Windows.Forms.CheckBox
+    Friend WithEvents rbtnSSTP As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnL2TP As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnPPTP As System.Windows.Forms.RadioButton
+    Friend WithEvents pnlOVPN As System.Windows.Forms.Panel
+    Friend WithEvents lsvOVPN As System.Windows.Forms.ListView
+    Friend WithEvents clmOSrvName As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmOSrvNote As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmOSrvSpeed As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmOSrvPort As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmOSrvAddr As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lblSupport As System.Windows.Forms.Label
+    Friend WithEvents pnlSS5 As System.Windows.Forms.Panel
+    Friend WithEvents pnlSSH As System.Windows.Forms.Panel
+    Friend WithEvents pbxMsgBar As System.Windows.Forms.PictureBox
+    Friend WithEvents pbxHome As System.Windows.Forms.PictureBox
+End Class

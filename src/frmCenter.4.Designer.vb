@@ -1,0 +1,53 @@
+Partial Class frmCenter
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TimerMem As System.Windows.Forms.Timer
+    Friend WithEvents lblLeftStatus As System.Windows.Forms.Label
+    Public WithEvents lblHomeNetworkCountryValue As System.Windows.Forms.Label
+    Friend WithEvents pbxFlag As System.Windows.Forms.PictureBox
+    Friend WithEvents cbxHide As System.Windows.Forms.CheckBox
+    Friend WithEvents RefreshLoadingProgress As CSharpWin.LoadingProgress
+    Friend WithEvents lblVersion As System.Windows.Forms.Label
+    Friend WithEvents BackgroundWorkerInit As System.ComponentModel.BackgroundWorker
+    Friend WithEvents News As System.Windows.Forms.WebBrowser
+    Friend WithEvents cbxAllowLAN As System.Windows.Forms.CheckBox
+    Friend WithEvents tbxSSPass As System.Windows.Forms.TextBox
+    Public WithEvents lblSSPass As System.Windows.Forms.Label
+    Friend WithEvents tbxSSPort As System.Windows.Forms.TextBox
+    Public WithEvents lblSSPort As System.Windows.Forms.Label
+    Friend WithEvents lsvShadowSocks As System.Windows.Forms.ListView
+    Friend WithEvents clmSrvNameSS As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvNoteSS As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvSpeedSS As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvPortSS As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvGroupSS As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvGeoSS As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvAddrSS As System.Windows.Forms.ColumnHeader
+    Friend WithEvents BackgroundWorkerServerList As System.ComponentModel.BackgroundWorker
+    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents tbxSSHLocalPort As System.Windows.Forms.TextBox
+    Friend WithEvents lblSSHLocalPort As System.Windows.Forms.Label
+    Friend WithEvents cbxTunXray As System.Windows.Forms.CheckBox
+    Friend WithEvents BackgroundWorkerGetRoutes As System.ComponentModel.BackgroundWorker
+    Friend WithEvents rbtnV2Ray As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnTrojan As System.Windows.Forms.RadioButton
+    Friend WithEvents btnSetInstallShrew As System.Windows.Forms.Button
+    Friend WithEvents ToolStripMenuItemViewVPNLog As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblIPSec As System.Windows.Forms.Label
+    Friend WithEvents pnlIPSec As System.Windows.Forms.Panel
+    Friend WithEvents cbxDedIP As System.Windows.Forms.CheckBox
+    Friend WithEvents lsvIPSec As System.Windows.Forms.ListView
+    Friend WithEvents clmSrvNameIP As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvNoteIP As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSpeedIP As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvGroupIP As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvGeoIP As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmSrvAddrIP As System.Windows.Forms.ColumnHeader
+    Friend WithEvents rbtnIKEv1 As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnIKEv2 As System.Windows.Forms.RadioButton
+    Friend WithEvents pbxus As System.Windows.Forms.PictureBox
+    Friend WithEvents pbxcn As System.Windows.Forms.PictureBox
+    Friend WithEvents pbxtw As System.Windows.Forms.PictureBox
+    Friend WithEvents cbxTunSS As System.Windows.Forms.CheckBox
+End Class
