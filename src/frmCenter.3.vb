@@ -32,12 +32,12 @@ Partial Public Class frmCenter
         TimerMsgBar.AutoReset = True
         TimerMsgBar.Enabled = False
 
-        ' GetINI falls back to an empty string when the key is absent, so these values are "" on a
-        ' first run rather than Nothing.
+        ' GetINI falls back to the default given when the key is absent, so these values are "" on
+        ' a first run rather than Nothing, and Mode is "0", which reads as L2TP.
         VPNAddr = GetINI("Account", "SrvAddr", "", setpath)
         VPNSrvName = GetINI("Account", "SrvName", "", setpath)
 
-        VPNMode = GetINI("Account", "Mode", "", setpath)
+        VPNMode = GetINI("Account", "Mode", "0", setpath)
         UUIDs = GetINI("Account", "UUIDs", "", setpath)
     End Sub
 

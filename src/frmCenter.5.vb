@@ -385,7 +385,7 @@ Partial Public Class frmCenter
                         Dim flagUrl As Object = "http://www.netcheck.example/flag/" & flagCode & ".gif"
                         flagClient.DownloadFile(flagUrl, flagPath)
                     End If
-                    pbxFlag.Image = System.Drawing.Image.FromFile(flagPath)
+                    pbxFlag.Image = System.Drawing.Image.FromStream(New MemoryStream(File.ReadAllBytes(flagPath)))
                 End If
             Else
                 lblHomeNetworkCountryValue.Text = "Unkown"

@@ -58,8 +58,8 @@ Public Class frmLogin
 
 
         AuthStatus = EnmuAuthStatus.Begin
-        Dim csp As New csProxy()
-        csp.DisableProxy()
+        Dim csp As New sysProxy()
+        csp.close()
 
 
         If My.Settings.AutoLogin Then

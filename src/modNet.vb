@@ -182,7 +182,7 @@ Module modNet
         frmCenter.TimerSocks.Enabled = True
         frmCenter.TimerSocks.Start()
         If ClashMode = "app" Then
-            Dim ClashSSProxy As New csProxy
+            Dim ClashSSProxy As New sysProxy
             ClashSSProxy.SetProxy("127.0.0.1" + ":" + "8123")
         End If
     End Sub
@@ -208,8 +208,8 @@ Module modNet
         frmCenter.TimerSocks.Stop()
         frmCenter.TimerSocks.Enabled = False
         If ClashMode = "app" Then
-            Dim ClashSSProxy As New csProxy
-            ClashSSProxy.DisableProxy()
+            Dim ClashSSProxy As New sysProxy
+            ClashSSProxy.close()
         End If
 
     End Sub
