@@ -1,0 +1,8 @@
+#!/usr/bin/env bash
+# Builds everything (./build.sh) and runs the tests under Mono on a virtual X display.
+# The tests start the stand-in server and put the host stand-ins in place themselves.
+set -euo pipefail
+cd "$(dirname "$0")"
+./build.sh
+export MONO_IOMAP=all
+xvfb-run -a -s "-screen 0 1024x768x24" dotnet test tests/ZENVITO.Tests.vbproj --no-build "$@"
