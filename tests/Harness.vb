@@ -42,6 +42,9 @@ Public Module Harness
     End Function
 
     Private Sub Prepare()
+        ' The pointer rests in the screen's corner, away from the windows (a tooltip under it
+        ' would come and go for ever).
+        Cursor.Position = New Drawing.Point(0, 0)
         Directory.CreateDirectory(Path.Combine(DataDir(), "img"))
         Directory.CreateDirectory(Path.Combine(AppDir(), "bin"))
         For Each file As String In Directory.GetFiles(Path.Combine(TestsBin, "bin"))
@@ -51,7 +54,7 @@ Public Module Harness
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & Port)
         Environment.SetEnvironmentVariable("PATH", Path.Combine(HostBin, "path") & ":" & Environment.GetEnvironmentVariable("PATH"))
         StartServer()
-        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() StopServer()
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() StopServer()
     End Sub
 
     Public Sub StartServer()
@@ -130,6 +133,15 @@ Public Module Harness
             Application.DoEvents()
             Thread.Sleep(10)
         End While
+    End Sub
+
+    ''' <summary>Raises an event of a control or component the way a user's action does.</summary>
+    Public Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As EventArgs)
+        target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
+    End Sub
+
+    Public Sub Click(ByVal target As Control)
+        Raise(target, "OnClick", EventArgs.Empty)
     End Sub
 
     Public Function Center() As frmCenter

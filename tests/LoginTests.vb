@@ -20,8 +20,9 @@ Public Class LoginTests
     Friend Shared Sub LoggedIn()
         Fresh()
         StartProgram()
-        TypeAndLogin(Login(), "demo", "demo123")
-        WaitFor(Function() Center().Visible, "the main window")
+        Dim window As frmLogin = Login()
+        TypeAndLogin(window, "demo", "demo123")
+        WaitFor(Function() Center().Visible, "the main window: " & window.lblLoginStatus.Text & window.lblLoginMsg.Text & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.Name)))
     End Sub
 
     <Fact>
@@ -145,6 +146,49 @@ Public Class LoginTests
                      Assert.Single(Boxes)
                      Assert.Equal("Network Error...", Login().lblLoginStatus.Text)
                      Assert.False(Center().Visible)
+                 Finally
+                     StartServer()
+                 End Try
+             End Sub)
+    End Sub
+    <Fact>
+    Public Sub HomePageShowsTheAddressCountryFlagAndSpeeds()
+        OnUI(Sub()
+                 LoggedIn()
+                 WaitFor(Function() Center().lblHomeNetworkIPValue.Text = "127.0.0.1", "the address")
+                 Assert.Equal("UNITED STATES", Center().lblHomeNetworkCountryValue.Text)
+                 Assert.NotNull(Center().pbxFlag.Image)
+                 Assert.True(File.Exists(Path.Combine(DataDir(), "img", "us.gif")))
+                 Center().lblHomeNetworkIPValue.Text = ""
+                 Click(Center().RefreshLoadingProgress)
+                 WaitFor(Function() Center().lblHomeNetworkIPValue.Text = "127.0.0.1", "the address again")
+                 WaitFor(Function() Center().lblHomeNetworkUpValue.Text.EndsWith("/s") AndAlso Center().lblHomeNetworkDwnValue.Text.EndsWith("/s"), "the speeds")
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SettingsPageUpdatesTheServerListAndTheRouteTable()
+        OnUI(Sub()
+                 LoggedIn()
+                 Click(Center().lblSet)
+                 File.Delete(Path.Combine(DataDir(), "list.json"))
+                 Center().btnSetUpdateList.PerformClick()
+                 Assert.Equal("Updating server list...", Center().lblMsg.Text)
+                 WaitFor(Function() Center().lblMsg.Text = "Servers updated", "the server list")
+                 Assert.Contains("127.0.0.9", File.ReadAllText(Path.Combine(DataDir(), "list.json")))
+                 File.Delete(Path.Combine(DataDir(), "addroutecn.txt"))
+                 Center().btnSetUpdateCNRoute.PerformClick()
+                 Assert.Equal("Updating route tables...", Center().lblMsg.Text)
+                 WaitFor(Function() File.Exists(Path.Combine(DataDir(), "addroutecn.txt")), "the route table")
+                 Assert.Equal("Route table updated", Center().lblMsg.Text)
+                 StopServer()
+                 Try
+                     Center().btnSetUpdateCNRoute.PerformClick()
+                     WaitFor(Function() Center().lblMsg.Text = "Route table update failed", "the failed route update")
+                     ' The server list falls back to a single node of the code's own.
+                     Center().btnSetUpdateList.PerformClick()
+                     WaitFor(Function() Center().btnSetUpdateList.Enabled AndAlso Not Center().BackgroundWorkerServerList.IsBusy, "the failed list update")
+                     Assert.Contains("u.fallback.example", File.ReadAllText(Path.Combine(DataDir(), "list.json")))
                  Finally
                      StartServer()
                  End Try
