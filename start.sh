@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Starts ZENVITO under Mono: builds it, puts the stand-ins of the Windows host in place, starts
 # the stand-in of the service's servers, then the program, on the desktop's display or, where
-# there is none, under Xvfb. See README.md.
+# there is none, under Xvfb with a window manager (minimizing to the tray needs one). See README.md.
 set -euo pipefail
 cd "$(dirname "$0")"
 ./build.sh
@@ -21,5 +21,5 @@ cd src/bin/Debug/net48
 if [ -n "${DISPLAY:-}" ]; then
   mono ZENVITO.exe "$@"
 else
-  xvfb-run -a -s "-screen 0 1024x768x24" mono ZENVITO.exe "$@"
+  xvfb-run -a -s "-screen 0 1024x768x24" bash -c 'openbox >/dev/null 2>&1 & exec mono ZENVITO.exe "$@"' start "$@"
 fi

@@ -167,11 +167,11 @@ Partial Public Class frmCenter
 
 #Region "Menu Click"
     ''' <summary>
-    ''' Double-clicking the tray icon toggles the window. A minimized window is restored, and a
-    ''' normal one is minimized, which triggers the hide in Resize.
+    ''' Double-clicking the tray icon toggles the window. A minimized or hidden window is restored,
+    ''' and a normal one is minimized, which triggers the hide in Resize.
     ''' </summary>
     Private Sub NotifyIcon_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIcon.MouseDoubleClick
-        If Me.WindowState = FormWindowState.Minimized Then
+        If Me.WindowState = FormWindowState.Minimized Or Not Me.Visible Then
             Me.ShowInTaskbar = True
             ' Show must come before setting WindowState back to Normal, because Resize called
             ' Hide() and the window is otherwise not visible.

@@ -261,7 +261,7 @@ Partial Public Class frmCenter
     Private Sub rbtnIKE_CheckedChanged(sender As Object, e As EventArgs) Handles rbtnIKEv2.CheckedChanged
         If rbtnIKEv2.Checked Then
             VPNMode = EnmuVPNModeChoice.IKEv2
-            RefreshList(lsvVPN, "IKEv2", SrvGroupSelect)
+            RefreshList(lsvIPSec, "IKEv2", SrvGroupSelect)
             VPNModeDisplay = "IKEv2"
         End If
     End Sub
@@ -278,7 +278,7 @@ Partial Public Class frmCenter
                 End If
                 If ShrewPath IsNot Nothing Then
                     VPNMode = EnmuVPNModeChoice.IKEv1
-                    RefreshList(lsvVPN, "IKEv1", SrvGroupSelect)
+                    RefreshList(lsvIPSec, "IKEv1", SrvGroupSelect)
                     VPNModeDisplay = "IKEv1"
                 Else
                     ' Checking IKEv2 raises its own handler, so the mode falls back to IKEv2

@@ -11,11 +11,8 @@ Public Class frmRoute
             If lbxMyRoute.SelectedIndex = "-1" Then
                 lbxMyRoute.Items.Insert(lbxMyRoute.Items.Count, tbxSubnet.Text & "/" & tbxNetmask.Text)
             Else
-                lbxMyRoute.Items.Insert(lbxMyRoute.SelectedIndex, tbxSubnet.Text & "/" & tbxNetmask.Text)
-                ' Inserting at the selected index and then removing the selected item replaces
-                ' that entry in place. Items.Remove removes the first equal string, so an earlier
-                ' duplicate may go instead.
-                lbxMyRoute.Items.Remove(lbxMyRoute.Items(lbxMyRoute.SelectedIndex))
+                ' The selected entry is replaced in place.
+                lbxMyRoute.Items(lbxMyRoute.SelectedIndex) = tbxSubnet.Text & "/" & tbxNetmask.Text
             End If
         End If
     End Sub

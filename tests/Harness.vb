@@ -144,6 +144,23 @@ Public Module Harness
         Raise(target, "OnClick", EventArgs.Empty)
     End Sub
 
+    ''' <summary>Runs act on the first form of type T that is shown from now on (a dialog's script).</summary>
+    Public Sub WhenShown(Of T As Form)(ByVal act As Action(Of T))
+        Dim poll As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler poll.Tick, Sub()
+                                  Dim shown As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                  If shown Is Nothing Then Return
+                                  poll.Dispose()
+                                  act(shown)
+                              End Sub
+        poll.Start()
+    End Sub
+
+    ''' <summary>The first column of each row of a list: the server names.</summary>
+    Public Function Names(ByVal list As ListView) As String()
+        Return list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
+    End Function
+
     Public Function Center() As frmCenter
         Return Global.ZENVITO.My.MyProject.Forms.frmCenter
     End Function
