@@ -17,7 +17,7 @@ cp $host/bundle $host/path/rundll32.exe
 
 # Beside the program and beside the tests: the Windows DLL stand-ins and the program's bin folder.
 for app in src/bin/Debug/net48 tests/bin/Debug/net48; do
-  gcc -shared -fPIC -O2 -o $app/libkernel32.so stubs/kernel32/kernel32.c
+  gcc -shared -fPIC -O2 -o $app/libkernel32.so stubs/kernel32/kernel32.c -lpthread
   gcc -shared -fPIC -O2 -o $app/libuser32.so stubs/user32/user32.c -lX11
   mkdir -p $app/bin
   cp $host/bundle $app/bin/conn.exe

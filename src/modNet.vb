@@ -41,7 +41,6 @@ Module modNet
     Public VPNSrvName As String
     Public VPNStatus As EnmuVPNStatus
     Public Ss5Encode As String
-    Dim RouteProcess As Process
     Dim PolipoProcess As Process
     Public VPNProcess As Process
     Public connectionHandle As RasHandle
@@ -447,7 +446,7 @@ Module modNet
     ''' chosen to match the OS bitness.
     ''' </summary>
     Sub AddAutoRoute()
-        RouteProcess = New Process()
+        Dim RouteProcess As New Process()
         RouteProcess.StartInfo.FileName = "rundll32.exe"
         If is64Sys() Then
             RouteProcess.StartInfo.Arguments = " .\bin\x64\cmroute.dll,SetRoutes /STATIC_FILE_NAME .\data\addroutecn.txt /DONT_REQUIRE_URL /IPHLPAPI_ACCESS_DENIED_OK"
@@ -464,7 +463,7 @@ Module modNet
     ''' Removes the routes added by AddAutoRoute, using the delete script built by GenerateRoute.
     ''' </summary>
     Sub DelAutoRoute()
-        RouteProcess = New Process()
+        Dim RouteProcess As New Process()
         RouteProcess.StartInfo.FileName = "rundll32.exe"
         If is64Sys() Then
             RouteProcess.StartInfo.Arguments = " .\bin\x64\cmroute.dll,SetRoutes /STATIC_FILE_NAME .\data\delroutecn.txt /DONT_REQUIRE_URL /IPHLPAPI_ACCESS_DENIED_OK"
@@ -483,7 +482,7 @@ Module modNet
     ''' data.
     ''' </summary>
     Sub AddMyRoute()
-        RouteProcess = New Process()
+        Dim RouteProcess As New Process()
         RouteProcess.StartInfo.FileName = "rundll32.exe"
         If is64Sys() Then
             RouteProcess.StartInfo.Arguments = " .\bin\x64\cmroute.dll,SetRoutes /STATIC_FILE_NAME .\data\myrouteup.txt /DONT_REQUIRE_URL /IPHLPAPI_ACCESS_DENIED_OK"
@@ -497,7 +496,7 @@ Module modNet
         RouteProcess.Start()
     End Sub
     Sub DelMyRoute()
-        RouteProcess = New Process()
+        Dim RouteProcess As New Process()
         RouteProcess.StartInfo.FileName = "rundll32.exe"
         If is64Sys() Then
             RouteProcess.StartInfo.Arguments = " .\bin\x64\cmroute.dll,SetRoutes /STATIC_FILE_NAME .\data\myroutedwn.txt /DONT_REQUIRE_URL /IPHLPAPI_ACCESS_DENIED_OK"

@@ -161,6 +161,23 @@ Public Module Harness
         Return list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
     End Function
 
+    ''' <summary>A private field of the program's, such as an icon a form holds.</summary>
+    Public Function Field(ByVal owner As Object, ByVal name As String) As Object
+        Return owner.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(owner)
+    End Function
+
+    ''' <summary>The calls the stand-ins on PATH (sc, Net, rundll32) recorded; cleared by Fresh.</summary>
+    Public Function Calls() As String()
+        Dim log As String = Path.Combine(HostBin, "path", "calls.log")
+        Return If(File.Exists(log), File.ReadAllLines(log), {})
+    End Function
+
+    ''' <summary>The dial-up connections active on the machine (the DotRas stand-in's files).</summary>
+    Public Function Connections() As String()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "DotRas")
+        Return If(Directory.Exists(folder), Directory.GetFiles(folder, "*.conn"), {})
+    End Function
+
     Public Function Center() As frmCenter
         Return Global.ZENVITO.My.MyProject.Forms.frmCenter
     End Function
@@ -184,17 +201,26 @@ Public Module Harness
         For Each proc As Process In Process.GetProcessesByName("conn").Concat(Process.GetProcessesByName("ipsecc"))
             proc.Kill()
         Next
-        Dim connections As String = Path.Combine(Path.GetTempPath(), "DotRas")
-        If Directory.Exists(connections) Then Directory.Delete(connections, True)
+        For Each file As String In Connections().Concat({Path.Combine(HostBin, "path", "calls.log")})
+            IO.File.Delete(file)
+        Next
         For Each file As String In Directory.GetFiles(DataDir())
             IO.File.Delete(file)
         Next
         Global.ZENVITO.My.MySettings.Default.Reset()
         VPNStatus = EnmuVPNStatus.Offline
+        VPNStatusDisplay = "Offline"
+        BtnConnectDisplay = "Connect"
         VPNMode = EnmuVPNModeChoice.L2TP
         VPNAddr = ""
         VPNSrvName = ""
         VPNProcess = Nothing
+        VPNRedial = False
+        UseAutoRoute = False
+        MyRoute = "0"
+        ClashMode = "tun"
+        XrayPremium = Nothing
+        DediWebV = Nothing
         connectionHandle = Nothing
         TCPCount = 15
         Boxes.Clear()

@@ -78,7 +78,7 @@ End Class
 ''' it is ended from another process. Handle Nothing watches every connection.
 ''' </summary>
 Public Class RasConnectionWatcher
-    Inherits Component
+    Inherits RasComponent
     Implements ISupportInitialize
 
     Public Event Connected As EventHandler(Of RasConnectionEventArgs)
@@ -138,14 +138,14 @@ Public Class RasConnectionWatcher
             For Each c As RasConnection In now
                 If Not _known.ContainsKey(c.Handle.Id) Then
                     _known(c.Handle.Id) = c
-                    RaiseEvent Connected(Me, New RasConnectionEventArgs(c))
+                    Raise(ConnectedEvent, New RasConnectionEventArgs(c))
                 End If
             Next
             For Each id As String In New List(Of String)(_known.Keys)
                 If Not now.Exists(Function(c) c.Handle.Id = id) Then
                     Dim gone As RasConnection = _known(id)
                     _known.Remove(id)
-                    RaiseEvent Disconnected(Me, New RasConnectionEventArgs(gone))
+                    Raise(DisconnectedEvent, New RasConnectionEventArgs(gone))
                 End If
             Next
         Catch ex As Exception

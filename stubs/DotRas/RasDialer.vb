@@ -3,6 +3,26 @@
 ' the user name is empty or the server name does not resolve; otherwise the connection becomes
 ' active (RasConnection). DialAsyncCancel ends a dial under way with Cancelled.
 
+''' <summary>
+''' The components raise their events on the thread that created them (the form's), as
+''' components synchronized with their form do: Mono's WinForms must not show windows, such as a
+''' tray balloon, from another thread.
+''' </summary>
+Public MustInherit Class RasComponent
+    Inherits Component
+
+    Private ReadOnly _context As System.Threading.SynchronizationContext = System.Threading.SynchronizationContext.Current
+
+    Protected Sub Raise(Of T As EventArgs)(ByVal handler As EventHandler(Of T), ByVal e As T)
+        If handler Is Nothing Then Return
+        If _context Is Nothing Then
+            handler(Me, e)
+        Else
+            _context.Post(Sub(state) handler(Me, e), Nothing)
+        End If
+    End Sub
+End Class
+
 Public Enum RasConnectionState
     OpenPort
     PortOpened
@@ -61,7 +81,7 @@ Public Class DialCompletedEventArgs
 End Class
 
 Public Class RasDialer
-    Inherits Component
+    Inherits RasComponent
 
     Public Event StateChanged As EventHandler(Of StateChangedEventArgs)
     Public Event DialCompleted As EventHandler(Of DialCompletedEventArgs)
@@ -106,7 +126,7 @@ Public Class RasDialer
             For Each state As RasConnectionState In [Enum].GetValues(GetType(RasConnectionState))
                 ' Each step takes a moment, as a real dial does; a cancel ends it between steps.
                 If _cancel.WaitOne(300) Then
-                    RaiseEvent DialCompleted(Me, New DialCompletedEventArgs(handle, Nothing, True, False, False))
+                    Raise(DialCompletedEvent, New DialCompletedEventArgs(handle, Nothing, True, False, False))
                     Return
                 End If
                 Dim failure As RasDialException = Nothing
@@ -126,14 +146,14 @@ Public Class RasDialer
                         RasConnection.Register(New RasConnection With {.Handle = handle, .EntryName = entryName, .PhoneBookPath = book, .Server = entry.PhoneNumber})
                 End Select
                 If failure IsNot Nothing Then
-                    RaiseEvent DialCompleted(Me, New DialCompletedEventArgs(handle, failure, False, False, False))
+                    Raise(DialCompletedEvent, New DialCompletedEventArgs(handle, failure, False, False, False))
                     Return
                 End If
-                RaiseEvent StateChanged(Me, New StateChangedEventArgs(state))
+                Raise(StateChangedEvent, New StateChangedEventArgs(state))
             Next
-            RaiseEvent DialCompleted(Me, New DialCompletedEventArgs(handle, Nothing, False, False, True))
+            Raise(DialCompletedEvent, New DialCompletedEventArgs(handle, Nothing, False, False, True))
         Catch ex As Exception
-            RaiseEvent [Error](Me, New ErrorEventArgs(ex))
+            Raise(ErrorEvent, New ErrorEventArgs(ex))
         End Try
     End Sub
 End Class

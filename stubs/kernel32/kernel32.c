@@ -3,10 +3,14 @@
  * lines, names compared without case, blanks around names and values ignored. Paths arrive as
  * the program writes them, with backslashes. */
 #include <ctype.h>
+#include <pthread.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
 #include <strings.h>
+
+/* Windows serializes access to a profile file; so do these functions, within the process. */
+static pthread_mutex_t lock = PTHREAD_MUTEX_INITIALIZER;
 
 static char *unix_path(const char *path)
 {
@@ -69,8 +73,8 @@ static int key_of(const char *line, char *key, size_t size, const char **value)
     return 1;
 }
 
-unsigned int GetPrivateProfileStringA(const char *app, const char *key, const char *def,
-                                      char *buf, unsigned int size, const char *file)
+static unsigned int get_string(const char *app, const char *key, const char *def,
+                               char *buf, unsigned int size, const char *file)
 {
     char name[1024], value[4096], current[1024] = "";
     const char *found = NULL, *v;
@@ -104,8 +108,17 @@ unsigned int GetPrivateProfileStringA(const char *app, const char *key, const ch
     return (unsigned int)n;
 }
 
+unsigned int GetPrivateProfileStringA(const char *app, const char *key, const char *def,
+                                      char *buf, unsigned int size, const char *file)
+{
+    pthread_mutex_lock(&lock);
+    unsigned int n = get_string(app, key, def, buf, size, file);
+    pthread_mutex_unlock(&lock);
+    return n;
+}
+
 /* A NULL key removes the section, a NULL string removes the key. Returns 0 on failure. */
-int WritePrivateProfileStringA(const char *app, const char *key, const char *str, const char *file)
+static int write_string(const char *app, const char *key, const char *str, const char *file)
 {
     char name[1024], current[1024];
     const char *v;
@@ -136,4 +149,12 @@ int WritePrivateProfileStringA(const char *app, const char *key, const char *str
     fclose(f);
     free_lines(lines, count);
     return 1;
+}
+
+int WritePrivateProfileStringA(const char *app, const char *key, const char *str, const char *file)
+{
+    pthread_mutex_lock(&lock);
+    int done = write_string(app, key, str, file);
+    pthread_mutex_unlock(&lock);
+    return done;
 }
