@@ -487,6 +487,7 @@ Partial Public Class frmCenter
     Private Sub cbxXrayPremium_CheckedChanged(sender As Object, e As EventArgs) Handles cbxXrayPremium.CheckedChanged
         If cbxXrayPremium.Checked Then
             lsvOVPN.Enabled = False
+            XrayPremium = "True"
             WriteINI("Account", "XrayPremium", "True", setpath)
         Else
             lsvOVPN.Enabled = True

@@ -160,7 +160,7 @@ Module modNet
         ' The paths are quoted because StartupPath may contain spaces.
         ClashProcess.StartInfo.Arguments = " -f " & """" & path1 & """" & " -d " & """" & path2 & """"
         ClashProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-        ClashProcess.StartInfo.WorkingDirectory = Application.StartupPath & "\bin\"
+        ClashProcess.StartInfo.WorkingDirectory = System.IO.Path.Combine(Application.StartupPath, "bin")
         ClashProcess.StartInfo.UseShellExecute = False
         ClashProcess.StartInfo.CreateNoWindow = True
         ClashProcess.Start()

@@ -24,6 +24,7 @@ Public Module Harness
     Public ReadOnly Answers As New Queue(Of DialogResult)
     Private Server As Process
     Private UI As Thread
+    Private Unprepared As ExceptionDispatchInfo
     Private ReadOnly Work As New BlockingCollection(Of Action)
 
     Public Function AppDir() As String
@@ -47,6 +48,10 @@ Public Module Harness
         Cursor.Position = New Drawing.Point(0, 0)
         Directory.CreateDirectory(Path.Combine(DataDir(), "img"))
         Directory.CreateDirectory(Path.Combine(AppDir(), "bin"))
+        For Each proc As Process In Process.GetProcessesByName("conn").Concat(Process.GetProcessesByName("ipsecc"))
+            proc.Kill()
+            proc.WaitForExit()
+        Next
         For Each file As String In Directory.GetFiles(Path.Combine(TestsBin, "bin"))
             IO.File.Copy(file, Path.Combine(AppDir(), "bin", Path.GetFileName(file)), True)
         Next
@@ -76,7 +81,11 @@ Public Module Harness
     End Sub
 
     Private Sub RunForms()
-        Prepare()
+        Try
+            Prepare()
+        Catch ex As Exception
+            Unprepared = ExceptionDispatchInfo.Capture(ex)
+        End Try
         Dim boxTimer As New Windows.Forms.Timer With {.Interval = 100}
         AddHandler boxTimer.Tick, AddressOf AnswerBoxes
         boxTimer.Start()
@@ -113,6 +122,7 @@ Public Module Harness
                      done.Set()
                  End Sub)
         done.Wait()
+        Unprepared?.Throw()
         failure?.Throw()
     End Sub
 
@@ -201,7 +211,7 @@ Public Module Harness
         For Each proc As Process In Process.GetProcessesByName("conn").Concat(Process.GetProcessesByName("ipsecc"))
             proc.Kill()
         Next
-        For Each file As String In Connections().Concat({Path.Combine(HostBin, "path", "calls.log")})
+        For Each file As String In Connections().Concat({Path.Combine(HostBin, "path", "calls.log"), Path.Combine(AppDir(), "bin", "calls.log"), Path.Combine(AppDir(), "bin", "config.yaml")})
             IO.File.Delete(file)
         Next
         For Each file As String In Directory.GetFiles(DataDir())
