@@ -77,8 +77,9 @@ Public Class MainWindowTests
                  Dim pings As Func(Of String()) = Function() c.lsvShadowSocks.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(2).Text).ToArray()
                  Assert.All(pings(), Sub(p) Assert.True(p = "Wait" OrElse p = "Err"))
                  WaitFor(Function() Not pings().Contains("Wait"), "the replies")
-                 ' Loopback answers in 0 ms, which the code shows as Err, as it does an unknown name.
-                 Assert.Equal({"Err", "Err", "Err"}, pings())
+                 ' An unknown name shows Err; loopback answers in 0 or 1 ms, and 0 ms also shows as Err.
+                 Assert.Equal("Err", pings()(0))
+                 Assert.All(pings().Skip(1), Sub(p) Assert.True(p = "Err" OrElse CInt(p) > 0, p))
              End Sub)
     End Sub
 

@@ -27,7 +27,8 @@ Module Program
     ''' <summary>The program's own file: a bundled program's executable, else the assembly.</summary>
     Function Own() As String
         Dim exe As String = Process.GetCurrentProcess().MainModule.FileName
-        Return If(Path.GetFileName(exe).StartsWith("mono"), Reflection.Assembly.GetEntryAssembly().Location, exe)
+        ' A path the program gave in Windows form (backslashes) is read as the same path here.
+        Return If(Path.GetFileName(exe).StartsWith("mono"), Reflection.Assembly.GetEntryAssembly().Location, exe).Replace("\"c, "/"c)
     End Function
 
     Function Name() As String

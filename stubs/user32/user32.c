@@ -1,7 +1,7 @@
 /* Stand-in for the functions of the Windows user32 DLL that SHANUEPTR declares, built as
  * libuser32.so for Mono's P/Invoke, over the X display: a window handle is the X window id,
- * top-level windows are the root window's children, a window's text is its WM_NAME and its
- * class the class part of WM_CLASS. */
+ * the top-level windows are the programs' windows (under a window manager's frames, where one
+ * runs), a window's text is its WM_NAME and its class the class part of WM_CLASS. */
 #include <stdint.h>
 #include <string.h>
 #include <X11/Xlib.h>
@@ -33,10 +33,44 @@ static int each_child(Window parent, enum_proc proc, intptr_t lparam, int recurs
     return go_on;
 }
 
+/* The window at or below w that has WM_STATE, which a window manager sets on the programs'
+ * windows it manages inside its frames; 0 when there is none. */
+static Window with_state(Window w)
+{
+    static Atom wm_state;
+    Atom type = None;
+    int format;
+    unsigned long count, after;
+    unsigned char *data = NULL;
+    Window root, up, *children = NULL, found = 0;
+    unsigned int n = 0;
+    if (!wm_state) wm_state = XInternAtom(display(), "WM_STATE", False);
+    XGetWindowProperty(display(), w, wm_state, 0, 0, False, AnyPropertyType, &type, &format,
+                       &count, &after, &data);
+    if (data) XFree(data);
+    if (type != None) return w;
+    if (XQueryTree(display(), w, &root, &up, &children, &n))
+        for (unsigned int i = 0; i < n && !found; i++) found = with_state(children[i]);
+    if (children) XFree(children);
+    return found;
+}
+
+/* A top-level window: the program's window in a frame, or the root's child itself. */
+static Window client_of(Window w)
+{
+    Window found = with_state(w);
+    return found ? found : w;
+}
+
 int EnumWindows(enum_proc proc, intptr_t lparam)
 {
+    Window root, up, *children = NULL;
+    unsigned int count = 0;
     if (!display()) return 0;
-    each_child(DefaultRootWindow(display()), proc, lparam, 0);
+    if (XQueryTree(display(), DefaultRootWindow(display()), &root, &up, &children, &count))
+        for (unsigned int i = 0; i < count && proc((intptr_t)client_of(children[i]), lparam); i++)
+            ;
+    if (children) XFree(children);
     return 1;
 }
 
