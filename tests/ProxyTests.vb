@@ -100,16 +100,18 @@ Public Class ProxyTests
         OnUI(Sub()
                  LoginTests.LoggedIn()
                  Dim c As frmCenter = Center()
-                 Click(c.lblWebVPN)
-                 c.lsvWebVPN.Items(2).Selected = True
+                 Click(c.lblSS5)
+                 c.tbxSSPort.Text = "8388"
+                 c.tbxSSPass.Text = "sspass"
+                 c.lsvShadowSocks.Items(2).Selected = True
                  c.btnConnect.PerformClick()
-                 Online("webvpn 127.0.0.9:8080")
+                 Online("ss 127.0.0.9:8388")
                  Disconnect()
                  Assert.Same(c.MyIconR, c.NotifyIcon.Icon)
                  Pump(5000)
                  Assert.Equal(EnmuVPNStatus.Offline, VPNStatus)
                  c.btnConnect.PerformClick()
-                 Online("webvpn 127.0.0.9:8080")
+                 Online("ss 127.0.0.9:8388")
                  c.Close()
                  WaitFor(Function() Process.GetProcessesByName("conn").Length = 0 AndAlso Not Answers1080(), "the core gone")
              End Sub)
