@@ -217,7 +217,16 @@ Public Module Harness
         For Each file As String In Directory.GetFiles(DataDir())
             IO.File.Delete(file)
         Next
-        Global.ZENVITO.My.MySettings.Default.Reset()
+        ' Mono's Reset reloads what an earlier run saved, so the defaults are set one by one.
+        With Global.ZENVITO.My.MySettings.Default
+            .UserName = ""
+            .SavePassword = False
+            .AutoLogin = False
+            .V2RayOnly = False
+            .OnStartup = False
+            .Save()
+        End With
+        V2RayOnly = False
         VPNStatus = EnmuVPNStatus.Offline
         VPNStatusDisplay = "Offline"
         BtnConnectDisplay = "Connect"
