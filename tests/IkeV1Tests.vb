@@ -25,7 +25,9 @@ Public Class IkeV1Tests
                  Assert.Equal({"Eror|Install IKEv1 driver first", "Warning|Please choose Standard Edition when install"}, Boxes)
                  Assert.True(c.rbtnIKEv2.Checked)
                  Assert.Equal(EnmuVPNModeChoice.IKEv2, VPNMode)
-                 WaitFor(Function() Registry.LocalMachine.OpenSubKey(Service) IsNot Nothing, "the installation")
+                 ' The key is read once the installer has finished, as a user would: Mono keeps the first
+                 ' reading of a key, so one made while the installer writes it would stay empty.
+                 WaitFor(Function() File.Exists(Path.Combine(AppDir(), "bin", "calls.log")) AndAlso File.ReadAllText(Path.Combine(AppDir(), "bin", "calls.log")).Contains("ikev1: installed"), "the installation")
                  Assert.Equal(Path.Combine(AppDir(), "bin", "ipsecd.exe") & " -service", Registry.LocalMachine.OpenSubKey(Service).GetValue("ImagePath"))
                  Assert.True(Directory.Exists(Path.GetDirectoryName(Site)))
                  c.rbtnIKEv1.Checked = True

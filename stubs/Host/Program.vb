@@ -37,6 +37,22 @@ Module Program
 
     ''' <summary>Appends one line to calls.log beside the program.</summary>
     Sub Record(ByVal line As String)
-        File.AppendAllText(Path.Combine(Path.GetDirectoryName(Own()), "calls.log"), Name() & ": " & line & Environment.NewLine)
+        Dim log As String = Path.Combine(Path.GetDirectoryName(Own()), "calls.log")
+        ' sc and Net run at the same moment; a lock file, created only by one at a time, keeps
+        ' their lines from overwriting each other.
+        Dim held As FileStream = Nothing
+        While held Is Nothing
+            Try
+                held = File.Open(log & ".lock", FileMode.CreateNew)
+            Catch ex As IOException
+                Threading.Thread.Sleep(10)
+            End Try
+        End While
+        Try
+            File.AppendAllText(log, Name() & ": " & line & Environment.NewLine)
+        Finally
+            held.Close()
+            File.Delete(log & ".lock")
+        End Try
     End Sub
 End Module
