@@ -144,6 +144,27 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub ChoosingADnsSetsItOnEachAdapterThatIsUp()
+        OnUI(Sub()
+                 LoginTests.LoggedIn()
+                 Dim c As frmCenter = Center()
+                 Click(c.lblSet)
+                 Dim adapters = Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces().Where(
+                     Function(n) n.OperationalStatus = Net.NetworkInformation.OperationalStatus.Up AndAlso
+                         n.GetIPProperties().UnicastAddresses.Any(Function(a) a.Address.AddressFamily = Net.Sockets.AddressFamily.InterNetwork)).ToArray()
+                 Assert.NotEmpty(adapters)
+                 For Each choice In {New With {.Index = 0, .Servers = "8.8.8.8,8.8.4.4"}, New With {.Index = 1, .Servers = "1.1.1.1,1.0.0.1"}}
+                     c.pbxSetDnsOK.Visible = True
+                     c.cbxDNSList.SelectedIndex = choice.Index
+                     Assert.False(c.pbxSetDnsOK.Visible)
+                     For Each adapter In adapters
+                         Assert.Equal(choice.Servers, Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Services\Tcpip\Parameters\Interfaces\" & adapter.Id).GetValue("NameServer"))
+                     Next
+                 Next
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CustomRoutesAreEditedSavedAndListedAgain()
         OnUI(Sub()
                  LoginTests.LoggedIn()
