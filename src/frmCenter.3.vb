@@ -68,6 +68,8 @@ Partial Public Class frmCenter
         Catch ex As Exception
 
         End Try
+        ' The tray icon goes here, on the forms' thread: left to the finalizer, it can hang the exit.
+        NotifyIcon.Dispose()
     End Sub
 
     Private Sub frmCenter_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
