@@ -426,6 +426,8 @@ Partial Public Class frmCenter
             sW.Flush()
             sW.Close()
             sW.Dispose()
+            ' Not the server's list: it is not marked current, so the next login fetches the list again.
+            jUpdateSN = ""
             btnSetUpdateList.Enabled = True
         End Try
 

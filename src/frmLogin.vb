@@ -37,7 +37,7 @@ Public Class frmLogin
             cbxSavePass.Checked = True
             Dim TmpPass As String = GetINI("Login", "Pass", "", setpath)
             Dim vByte As Byte() = Convert.FromBase64String(TmpPass)
-            tbxPass.Text = Encoding.Default.GetString(vByte)
+            tbxPass.Text = Encoding.Default.GetString(Unprotect(vByte))
         Else
             cbxSavePass.Checked = False
         End If
@@ -92,7 +92,8 @@ Public Class frmLogin
 
         If cbxSavePass.Checked Then
             Dim bPass As Byte() = Encoding.Default.GetBytes(tbxPass.Text)
-            WriteINI("Login", "Pass", Convert.ToBase64String(bPass), setpath)
+            ' Encrypted for this Windows user, not only encoded.
+            WriteINI("Login", "Pass", Convert.ToBase64String(ProtectedData.Protect(bPass, Nothing, DataProtectionScope.CurrentUser)), setpath)
         Else
             WriteINI("Login", "Pass", "", setpath)
         End If
@@ -109,6 +110,7 @@ Public Class frmLogin
 
         CheckForIllegalCrossThreadCalls = False
         '验证用户登陆状态
+        AuthReqResult = Nothing
 
         Dim bs2 As [Byte]() = System.Text.Encoding.GetEncoding(0).GetBytes(tbxPass.Text)
         Dim Base6412 As String = Convert.ToBase64String(bs2)
@@ -120,9 +122,9 @@ Public Class frmLogin
 
         Dim AuthReq As String
         If V2RayOnly Then
-            AuthReq = APIProtocol & APIURL & "/login.php?user=" & tbxUser.Text & "&v2=v2"
+            AuthReq = APIProtocol & APIURL & "/login.php?user=" & Uri.EscapeDataString(tbxUser.Text) & "&v2=v2"
         Else
-            AuthReq = APIProtocol & APIURL & "/login.php?user=" & tbxUser.Text & "&pass=" & Base6412
+            AuthReq = APIProtocol & APIURL & "/login.php?user=" & Uri.EscapeDataString(tbxUser.Text) & "&pass=" & Uri.EscapeDataString(Base6412)
         End If
 
         Try
@@ -217,7 +219,7 @@ Public Class frmLogin
                     UUIDs = GetINI("Account", "UUIDs", "", setpath)
                     ClientType = jtype
                     VPNUserName = My.Settings.UserName
-                    VPNPassword = Encoding.Default.GetString(Convert.FromBase64String(GetINI("Login", "Pass", "", setpath)))
+                    VPNPassword = Encoding.Default.GetString(Unprotect(Convert.FromBase64String(GetINI("Login", "Pass", "", setpath))))
                     frmCenter.Show()
                     Me.Close()
                 End If
@@ -254,10 +256,8 @@ Public Class frmLogin
             fi.Flush()
             fi.Close()
             fi.Dispose()
-            If Me.Visible Then
-                frmCenter.Show()
-                Me.Close()
-            End If
+            ' Not the server's list: it is not marked current, so the next login fetches the list again.
+            jUpdateSN = ""
         End Try
     End Sub
 
@@ -273,6 +273,7 @@ Public Class frmLogin
             UpdateLabelText("Servers Update Failed...", lblLoginStatus)
             frmCenter.Show()
             Me.Close()
+            Exit Sub
         End If
         lblLoginStatus.Text = "Updating Route Tables..."
 
@@ -298,8 +299,6 @@ Public Class frmLogin
 
         Catch
             UpdateLabelText("Route Table Failed", lblLoginStatus)
-            frmCenter.Show()
-            Me.Close()
         End Try
     End Sub
     Private Sub BackgroundWorkerAddRouteList_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorkerAddRouteList.RunWorkerCompleted
@@ -427,6 +426,15 @@ Public Class frmLogin
         pnlLoginAfter.Visible = False
         pnlLoginBefore.Visible = True
     End Sub
+
+    ''' <summary>The saved password's bytes; one saved before it was encrypted reads as it stands.</summary>
+    Private Function Unprotect(ByVal saved As Byte()) As Byte()
+        Try
+            Return ProtectedData.Unprotect(saved, Nothing, DataProtectionScope.CurrentUser)
+        Catch ex As CryptographicException
+            Return saved
+        End Try
+    End Function
 
     Private Sub UpdateLabelText(text As String, control As Control)
         Dim method As MethodInvoker = Sub()

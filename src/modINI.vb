@@ -11,9 +11,9 @@ Module modINI
 
     Public Function GetINI(ByVal Section As String, ByVal AppName As String, ByVal lpDefault As String, ByVal FileName As String) As String
         Dim buf As String
-        ' LSet pads buf to 256 characters so the API has a writable buffer; stored values longer
-        ' than 255 characters come back cut off.
-        buf = LSet(buf, 256)
+        ' LSet pads buf to 1024 characters so the API has a writable buffer (an encrypted password
+        ' takes over 255); stored values longer than 1023 characters come back cut off.
+        buf = LSet(buf, 1024)
         GetPrivateProfileString(Section, AppName, lpDefault, buf, Len(buf), FileName)
         ' The API writes a null-terminated string into the padding, so everything from the first
         ' null character on is dropped.

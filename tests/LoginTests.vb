@@ -16,6 +16,14 @@ Public Class LoginTests
         StartProgram()
     End Sub
 
+    ''' <summary>Starts the program again and logs in: the list comes from the server again.</summary>
+    Private Shared Sub NextLoginFetchesTheList()
+        Restart()
+        TypeAndLogin(Login(), "demo", "demo123")
+        WaitFor(Function() Center().Visible, "the main window again")
+        Assert.Contains("127.0.0.9", File.ReadAllText(Path.Combine(DataDir(), "list.json")))
+    End Sub
+
     ''' <summary>Logs in as demo from a fresh start and waits for the main window.</summary>
     Friend Shared Sub LoggedIn()
         Fresh()
@@ -76,7 +84,8 @@ Public Class LoginTests
                  Login().cbxAutoLogin.Checked = True
                  TypeAndLogin(Login(), "demo", "demo123")
                  WaitFor(Function() Center().Visible, "the main window")
-                 Assert.Equal(Convert.ToBase64String(Text.Encoding.Default.GetBytes("demo123")), Ini("Login", "Pass"))
+                 ' Encrypted, not only encoded.
+                 Assert.NotEqual(Convert.ToBase64String(Text.Encoding.Default.GetBytes("demo123")), Ini("Login", "Pass"))
                  Restart()
                  WaitFor(Function() Center().Visible, "the main window after the restart")
                  Assert.Equal("DEMO", Center().lblHomeAccountNameValue.Text)
@@ -102,6 +111,38 @@ Public Class LoginTests
                  Assert.True(Login().cbxV2RayOnly.Checked)
                  Assert.False(Login().tbxPass.Visible)
                  Assert.False(Login().cbxAutoLogin.Checked)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ANameAndPasswordWithReservedCharactersArriveAsTyped()
+        OnUI(Sub()
+                 Fresh()
+                 StartProgram()
+                 ' The password's Base64 is "fn5+Pz8/".
+                 TypeAndLogin(Login(), "guest+1", "~~~???")
+                 WaitFor(Function() Center().Visible, "the main window")
+                 Assert.Equal("GUEST+1", Center().lblHomeAccountNameValue.Text)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AServiceLostAfterTheSignInStillOpensTheMainWindowAndTheListIsFetchedNextTime()
+        OnUI(Sub()
+                 Fresh()
+                 StartProgram()
+                 Dim window As frmLogin = Login()
+                 ' The service goes away once it has answered the sign-in.
+                 AddHandler window.BackgroundWorkerAuth.DoWork, Sub() StopServer()
+                 TypeAndLogin(window, "demo", "demo123")
+                 Try
+                     WaitFor(Function() Center().Visible, "the main window")
+                     Assert.Contains("node.example", File.ReadAllText(Path.Combine(DataDir(), "list.json")))
+                     Assert.Equal("Route Update Failed", window.lblLoginStatus.Text)
+                 Finally
+                     StartServer()
+                 End Try
+                 NextLoginFetchesTheList()
              End Sub)
     End Sub
 
@@ -192,6 +233,8 @@ Public Class LoginTests
                  Finally
                      StartServer()
                  End Try
+                 ' The fallback is not taken for the server's list: the next login fetches it again.
+                 NextLoginFetchesTheList()
              End Sub)
     End Sub
 End Class

@@ -23,8 +23,8 @@ Public Class StartTests
                  WriteINI("Account", "SrvName", "Japan", setpath)
                  Assert.Equal("Japan", GetINI("account", "srvname", "", setpath))
                  Assert.Equal("8388", GetINI("Shadow", "Port", "", setpath))
-                 WriteINI("Account", "Long", New String("x"c, 300), setpath)
-                 Assert.Equal(New String("x"c, 255), GetINI("Account", "Long", "", setpath))
+                 WriteINI("Account", "Long", New String("x"c, 1100), setpath)
+                 Assert.Equal(New String("x"c, 1023), GetINI("Account", "Long", "", setpath))
              End Sub)
     End Sub
 End Class

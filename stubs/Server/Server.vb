@@ -40,7 +40,7 @@ Module Server
             Dim url As New Uri(New Uri("http://localhost"), request(1))
             Dim query As New Dictionary(Of String, String)
             For Each pair As String In url.Query.TrimStart("?"c).Split("&"c)
-                If pair.Contains("=") Then query(pair.Substring(0, pair.IndexOf("="c))) = Uri.UnescapeDataString(pair.Substring(pair.IndexOf("="c) + 1))
+                If pair.Contains("=") Then query(pair.Substring(0, pair.IndexOf("="c))) = WebUtility.UrlDecode(pair.Substring(pair.IndexOf("="c) + 1))
             Next
             Dim caller As String = CType(client.Client.RemoteEndPoint, IPEndPoint).Address.ToString()
             Dim status As String = "200 OK"
