@@ -57,13 +57,17 @@ Partial Public Class frmCenter
 
     Private Sub frmCenter_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
-            ' FormClosing runs before FormClosed and is the only place SS5Stop is called. If the
-            ' connection is already gone when FormClosed runs, that second lookup just finds
-            ' nothing.
+            ' FormClosing runs before FormClosed. If the connection is already gone when FormClosed
+            ' runs, that second lookup just finds nothing.
             Dim connection As RasConnection = RasConnection.GetActiveConnectionByHandle(connectionHandle)
             If connection IsNot Nothing Then
                 connection.HangUp()
             End If
+        Catch ex As Exception
+
+        End Try
+        ' The proxy helpers are stopped also when there was no dial-up connection to look up.
+        Try
             SS5Stop()
         Catch ex As Exception
 
@@ -354,6 +358,7 @@ Partial Public Class frmCenter
         Dim regkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
         Try
             regkey = regkey.CreateSubKey("System\CurrentControlSet\Control\Network\NewNetworkWindowOff")
+            regkey.Close()
             ' The confirmation icon is shown only after the registry call succeeds.
             pbxSetNetworkOff.Visible = True
         Catch ex As Exception

@@ -156,6 +156,7 @@ Partial Public Class frmCenter
             ' Passing False makes a missing value no error.
             rkApp.DeleteValue("VPN Access", False)
         End If
+        rkApp.Close()
     End Sub
     Private Sub cbxSetUniqueIP_CheckedChanged(sender As Object, e As EventArgs) Handles cbxSetUniqueIP.CheckedChanged
         ' All dedicated-IP inputs are enabled or disabled together, and the flag is stored as "1"
@@ -275,6 +276,7 @@ Partial Public Class frmCenter
                 If rkeyShrew IsNot Nothing Then
                     ' ImagePath holds the installed driver's service path.
                     ShrewPath = rkeyShrew.GetValue("ImagePath")
+                    rkeyShrew.Close()
                 End If
                 If ShrewPath IsNot Nothing Then
                     VPNMode = EnmuVPNModeChoice.IKEv1

@@ -120,14 +120,14 @@ Partial Public Class frmCenter
             btnSpeed.Visible = False
         End If
         If VPNStatus <> EnmuVPNStatus.Online Then
-            If pnlVPN.Visible = True And (VPNMode <> EnmuVPNModeChoice.L2TP Or VPNMode <> EnmuVPNModeChoice.PPTP _
-                           Or VPNMode <> EnmuVPNModeChoice.SSTP) Then
+            If pnlVPN.Visible = True And (VPNMode <> EnmuVPNModeChoice.L2TP And VPNMode <> EnmuVPNModeChoice.PPTP _
+                           And VPNMode <> EnmuVPNModeChoice.SSTP) Then
                 RefreshList(lsvVPN, "L2TP", "ALL")
                 VPNMode = EnmuVPNModeChoice.L2TP
                 VPNAddr = ""
                 VPNModeDisplay = "L2TP"
-            ElseIf pnlOVPN.Visible = True And (VPNMode <> EnmuVPNModeChoice.Trojan Or VPNMode <> EnmuVPNModeChoice.VLESS _
-                                Or VPNMode <> EnmuVPNModeChoice.V2Ray Or VPNMode <> EnmuVPNModeChoice.VLESS) Then
+            ElseIf pnlOVPN.Visible = True And (VPNMode <> EnmuVPNModeChoice.Trojan And VPNMode <> EnmuVPNModeChoice.VLESS _
+                                And VPNMode <> EnmuVPNModeChoice.V2Ray And VPNMode <> EnmuVPNModeChoice.VLESS) Then
                 VPNMode = EnmuVPNModeChoice.Trojan
                 RefreshList(lsvOVPN, "Trojan", "ALL")
                 VPNAddr = ""
@@ -138,7 +138,7 @@ Partial Public Class frmCenter
                 VPNAddr = ""
                 VPNModeDisplay = "Shadowsocks"
                 Ss5Encode = "rc4-md5"
-            ElseIf pnlIPSec.Visible = True And (VPNMode <> EnmuVPNModeChoice.IKEv2 Or VPNMode <> EnmuVPNModeChoice.IKEv1) Then
+            ElseIf pnlIPSec.Visible = True And (VPNMode <> EnmuVPNModeChoice.IKEv2 And VPNMode <> EnmuVPNModeChoice.IKEv1) Then
                 RefreshList(lsvIPSec, "IKE", "ALL")
                 VPNMode = EnmuVPNModeChoice.IKEv2
                 rbtnIKEv2.Checked = True
@@ -282,7 +282,8 @@ Partial Public Class frmCenter
         Dim Result As String
         If VPNMode = EnmuVPNModeChoice.IKEv1 Then
             If Process.GetProcessesByName("ipsecc").Length <> 0 Then
-                hWndPtr = Marshal.AllocHGlobal(200)
+                ' 200 UTF-16 characters.
+                hWndPtr = Marshal.AllocHGlobal(400)
                 Dim SHANUEPTR As New SHANUEPTR()
                 For Each w As ApiWindow In SHANUEPTR.GetTopLevelWindows()
                     If w.MainWindowTitle = "VPN Connect - elnerex" Then
@@ -310,6 +311,7 @@ Partial Public Class frmCenter
                         Next
                     End If
                 Next
+                Marshal.FreeHGlobal(hWndPtr)
             Else
                 TimerSocks.Interval = 1000
                 TimerSocks.Stop()

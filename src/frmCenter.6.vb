@@ -380,7 +380,6 @@ Partial Public Class frmCenter
                         End If
                         bytesSent(idx) = ipv4Stats.BytesSent
                         bytesReceived(idx) = ipv4Stats.BytesReceived
-                        InitNicStats = True
 
                         TotalSent += sent(idx)
                         TotalReceived += received(idx)
@@ -399,6 +398,7 @@ Partial Public Class frmCenter
                 ' call.
                 Thread.Sleep(10)
             Next
+            InitNicStats = True
         Catch ex As Exception
 
         End Try

@@ -4,8 +4,8 @@ Imports System.Text
 Public Class frmRoute
 
     Private Sub btnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
-        ' Prefix lengths above 30 are rejected. Empty or non-numeric text makes CDec throw.
-        If CDec(tbxNetmask.Text) > 30 Then
+        ' Prefix lengths above 30, empty and non-numeric text are rejected.
+        If Not IsNumeric(tbxNetmask.Text) OrElse CDec(tbxNetmask.Text) > 30 Then
             MessageBox.Show("掩码错误")
         Else
             If lbxMyRoute.SelectedIndex = "-1" Then
@@ -49,7 +49,7 @@ Public Class frmRoute
 
     Private Sub btnRemove_Click(sender As Object, e As EventArgs) Handles btnRemove.Click
         If lbxMyRoute.SelectedIndex <> "-1" Then
-            lbxMyRoute.Items.Remove(lbxMyRoute.Items(lbxMyRoute.SelectedIndex))
+            lbxMyRoute.Items.RemoveAt(lbxMyRoute.SelectedIndex)
         End If
     End Sub
 

@@ -49,11 +49,14 @@ Module modDNS
             Dim bytesRead() As Byte = listener.Receive(clientEp)
             sender.Connect(DnsSrv, 53)
             sender.Send(bytesRead, bytesRead.Length)
+            Dim reply() As Byte = sender.Receive(Nothing)
+            listener.Send(reply, reply.Length, clientEp)
         End While
     End Sub
 
     Public Sub DnsStart()
         With New Thread(AddressOf serverThread)
+            .IsBackground = True
             .Start()
         End With
     End Sub

@@ -188,21 +188,25 @@ Module modNet
 
     ''' <summary>
     ''' The helpers are matched by process name without ".exe", so instances started by earlier runs
-    ''' are stopped as well.
+    ''' are stopped as well. One that has exited meanwhile or cannot be stopped is passed over.
     ''' </summary>
     Public Sub SS5Stop()
         For Each proc As Process In Process.GetProcesses
-            If proc.ProcessName.ToLower = "naive" Then
-                proc.Kill()
-            ElseIf proc.ProcessName.ToLower = "privoxy" Then
-                proc.Kill()
-            ElseIf proc.ProcessName.ToLower = "clash" Then
-                proc.Kill()
-            ElseIf proc.ProcessName.ToLower = "conn" Then
-                proc.Kill()
-            ElseIf proc.ProcessName.ToLower = "ssh" Then
-                proc.Kill()
-            End If
+            Try
+                If proc.ProcessName.ToLower = "naive" Then
+                    proc.Kill()
+                ElseIf proc.ProcessName.ToLower = "privoxy" Then
+                    proc.Kill()
+                ElseIf proc.ProcessName.ToLower = "clash" Then
+                    proc.Kill()
+                ElseIf proc.ProcessName.ToLower = "conn" Then
+                    proc.Kill()
+                ElseIf proc.ProcessName.ToLower = "ssh" Then
+                    proc.Kill()
+                End If
+            Catch ex As Exception
+
+            End Try
         Next
         frmCenter.TimerSocks.Stop()
         frmCenter.TimerSocks.Enabled = False
@@ -227,7 +231,8 @@ Module modNet
         Try
             VPNProcess.Start()
         Catch ex As Exception
-
+            ' Not started: there is no input to answer, and the port check takes the mode offline.
+            Exit Sub
         End Try
         ' Standard input is redirected so these two "y" lines can answer the confirmation prompts
         ' the client may ask.
@@ -302,15 +307,15 @@ Module modNet
         End If
 
         Dim configpolipo As String = My.Resources.polipo_config
-        ' Polipo forwards to SOCKS on 1080 and listens on 8123, the port that EnableProxy and
-        ' SS5Start hand to the system proxy.
+        ' Polipo forwards to SOCKS on 1080 and listens on 8123 of this machine only, the port that
+        ' EnableProxy and SS5Start hand to the system proxy.
         configpolipo = configpolipo.Replace("__SOCKS_PORT__", "1080")
         configpolipo = configpolipo.Replace("__POLIPO_BIND_PORT__", "8123")
-        configpolipo = configpolipo.Replace("__POLIPO_BIND_IP__", "0.0.0.0")
+        configpolipo = configpolipo.Replace("__POLIPO_BIND_IP__", "127.0.0.1")
         ByteArrayToFile(rdmstring & "\polipo.conf", Encoding.UTF8.GetBytes(configpolipo))
         PolipoProcess = New Process()
         PolipoProcess.StartInfo.FileName = rdmstring & "\ss_polipo.exe"
-        PolipoProcess.StartInfo.Arguments = " -c " & rdmstring & "\polipo.conf"
+        PolipoProcess.StartInfo.Arguments = " -c " & """" & rdmstring & "\polipo.conf" & """"
         PolipoProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
         PolipoProcess.StartInfo.UseShellExecute = True
         PolipoProcess.StartInfo.CreateNoWindow = True
@@ -325,6 +330,7 @@ Module modNet
             '尝试连接本地端口主机
             Dim tcpTest As New System.Net.Sockets.TcpClient("127.0.0.1", CInt(LocalPort))
             TCPCount = 16 '表示服务开启
+            tcpTest.Close()
         Catch
             TCPCount = TCPCount - 1
         End Try

@@ -33,6 +33,7 @@ Module modSrvList
         Str = New IO.StreamReader(StoreDir & "\list.json", System.Text.Encoding.UTF8)
         Dim strJson As String
         strJson = Str.ReadToEnd()
+        Str.Close()
 
         Dim jr As JsonReader
         jr = New JsonReader(strJson)
@@ -107,8 +108,6 @@ Module modSrvList
                 End If
             End If
         End While
-
-        Str.Close()
     End Sub
 
 

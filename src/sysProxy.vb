@@ -8,6 +8,7 @@ Public Class sysProxy
          Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings\", True) '打开互联网属性
          ' Enables whatever ProxyServer is already stored; the address is left unchanged.
          reg.SetValue("ProxyEnable", 1) '设置互联网属性启用代理。
+         reg.Close()
 
 
     End Sub
@@ -17,6 +18,7 @@ Public Class sysProxy
         Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings\", True) '打开互联网属性
         reg.SetValue("ProxyServer", str)  '设置互联网属性连接设置的代理地址
         reg.SetValue("ProxyEnable", 1)   '设置互联网属性启用代理
+        reg.Close()
 
     End Sub
 
@@ -24,6 +26,7 @@ Public Class sysProxy
         '关闭系统代理
         Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings\", True) '取消互联网属性启用代理。
         reg.SetValue("ProxyEnable", 0)
+        reg.Close()
     End Sub
 
     ''' <summary>
@@ -34,7 +37,8 @@ Public Class sysProxy
         Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings\", True) '打开互联网属性
         proxy = CStr(reg.GetValue("ProxyServer"))
         ' A missing ProxyEnable value reads as Nothing, which CBool turns into False.
-        Return CBool(reg.GetValue("ProxyEnable"))
+        ProxyStatus = CBool(reg.GetValue("ProxyEnable"))
+        reg.Close()
 
     End Function
 End Class

@@ -33,6 +33,11 @@ Public Class IkeV1Tests
                  c.rbtnIKEv1.Checked = True
                  Assert.Equal(EnmuVPNModeChoice.IKEv1, VPNMode)
                  Assert.Equal({"US West", "Hong Kong", "Lost"}, Names(c.lsvIPSec))
+                 ' Going back to the page keeps IKEv1.
+                 Click(c.lblHome)
+                 Click(c.lblIPSec)
+                 Assert.Equal(EnmuVPNModeChoice.IKEv1, VPNMode)
+                 Assert.Equal({"US West", "Hong Kong", "Lost"}, Names(c.lsvIPSec))
              End Sub)
     End Sub
 

@@ -22,6 +22,11 @@ Public Class MainWindowTests
                  Assert.Equal({"US West", "Japan", "Lost"}, Names(c.lsvVPN))
                  c.rbtnSSTP.Checked = True
                  Assert.Equal({"US West", "Hong Kong", "Lost"}, Names(c.lsvVPN))
+                 ' Going back to a page keeps the protocol chosen there.
+                 Click(c.lblHome)
+                 Click(c.lblVPN)
+                 Assert.Equal(EnmuVPNModeChoice.SSTP, VPNMode)
+                 Assert.Equal({"US West", "Hong Kong", "Lost"}, Names(c.lsvVPN))
                  c.lsvVPN.Items(1).Selected = True
                  Assert.Equal("Hong Kong", VPNSrvName)
                  Assert.Equal("127.0.0.4", VPNAddr)
@@ -33,6 +38,10 @@ Public Class MainWindowTests
                  Assert.Equal("443", VPNPort)
                  Assert.Equal("true", V2Ray_TLS)
                  c.rbtnVLESS.Checked = True
+                 Assert.Equal({"Lost", "France"}, Names(c.lsvOVPN))
+                 Click(c.lblHome)
+                 Click(c.lblOVPN)
+                 Assert.Equal(EnmuVPNModeChoice.VLESS, VPNMode)
                  Assert.Equal({"Lost", "France"}, Names(c.lsvOVPN))
                  c.rbtnTrojan.Checked = True
                  Assert.Equal({"Lost", "Germany", "UK"}, Names(c.lsvOVPN))
@@ -180,6 +189,7 @@ Public Class MainWindowTests
                                            add(r, "10.1.0.0", "16")
                                            add(r, "192.168.5.0", "24")
                                            add(r, "172.16.0.0", "31")
+                                           add(r, "172.16.0.0", "")
                                            r.lbxMyRoute.SelectedIndex = 0
                                            add(r, "10.2.0.0", "15")
                                            r.lbxMyRoute.SelectedIndex = -1
@@ -189,7 +199,7 @@ Public Class MainWindowTests
                                            r.btnSave.PerformClick()
                                        End Sub)
                  c.btnSetCustomRoute.PerformClick()
-                 Assert.Equal({"|掩码错误"}, Boxes)
+                 Assert.Equal({"|掩码错误", "|掩码错误"}, Boxes)
                  Assert.Equal({"10.2.0.0/15", "192.168.5.0/24"}, File.ReadAllLines(Path.Combine(DataDir(), "my.zone")))
                  Assert.Equal("add 10.2.0.0 mask 255.254.0.0 default METRIC default IF default" & vbLf & "add 192.168.5.0 mask 255.255.255.0 default METRIC default IF default" & vbLf,
                               File.ReadAllText(Path.Combine(DataDir(), "myrouteup.txt")))

@@ -55,7 +55,7 @@ Public Class RasConnection
     End Function
 
     Public Shared Function GetActiveConnectionByHandle(ByVal handle As RasHandle) As RasConnection
-        If handle Is Nothing Then Return Nothing
+        If handle Is Nothing Then Throw New ArgumentNullException("handle")
         Return GetActiveConnections().Find(Function(c) c.Handle.Id = handle.Id)
     End Function
 
