@@ -48,7 +48,7 @@ Partial Public Class frmCenter
         End If
     End Sub
 
-    Private Sub RasConnectionWatcher_Error(sender As Object, e As ErrorEventArgs) Handles RasDialer.Error 'If Connection break or failed will raise this
+    Private Sub RasDialer_Error(sender As Object, e As ErrorEventArgs) Handles RasDialer.Error 'If Connection break or failed will raise this
         VPNOffline()
     End Sub
 

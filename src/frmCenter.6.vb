@@ -145,7 +145,7 @@ Partial Public Class frmCenter
             WriteINI("Account", "Hide", "0", setpath)
         End If
     End Sub
-    Private Sub cbxPushCN_CheckedChanged(sender As Object, e As EventArgs) Handles cbxTunXray.CheckedChanged
+    Private Sub cbxTunXray_CheckedChanged(sender As Object, e As EventArgs) Handles cbxTunXray.CheckedChanged
         If cbxTunXray.Checked Then
             ClashMode = "tun"
             WriteINI("Account", "ClashMode", "tun", setpath)
@@ -471,7 +471,7 @@ Partial Public Class frmCenter
 
         End If
     End Sub
-    Private Sub cbxSSGlobal_CheckedChanged(sender As Object, e As EventArgs) Handles cbxTunSS.CheckedChanged
+    Private Sub cbxTunSS_CheckedChanged(sender As Object, e As EventArgs) Handles cbxTunSS.CheckedChanged
 
         If cbxTunSS.Checked Then
             ClashMode = "tun"
@@ -495,7 +495,7 @@ Partial Public Class frmCenter
             WriteINI("Account", "XrayPremium", "False", setpath)
         End If
     End Sub
-    Private Sub cbxWebVGlobal_CheckedChanged(sender As Object, e As EventArgs) Handles cbxTunWebV.CheckedChanged
+    Private Sub cbxTunWebV_CheckedChanged(sender As Object, e As EventArgs) Handles cbxTunWebV.CheckedChanged
         If cbxTunWebV.Checked Then
             ClashMode = "tun"
             WriteINI("Account", "ClashMode", "tun", setpath)
