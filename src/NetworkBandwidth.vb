@@ -2,7 +2,7 @@ Imports System.Net.NetworkInformation
 
 Public Class NetworkBandwidth
     ''' <summary>
-    ''' The machine's network interfaces, in the order GetSpeed3 keeps its counters.
+    ''' The machine's network interfaces, in the order GetSpeed keeps its counters.
     ''' </summary>
     Public Function GetNetInteface() As List(Of NetworkInterface)
         Return New List(Of NetworkInterface)(NetworkInterface.GetAllNetworkInterfaces())

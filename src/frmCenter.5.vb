@@ -343,7 +343,7 @@ Partial Public Class frmCenter
     End Sub
 
     Private Sub TimerSpeed_Tick(sender As Object, e As EventArgs) Handles TimerSpeed.Tick
-        GetCurSpeed = New Threading.Thread(AddressOf GetSpeed3)
+        GetCurSpeed = New Threading.Thread(AddressOf GetSpeed)
         GetCurSpeed.IsBackground = True
         If GetCurSpeed.IsAlive Then
             GetCurSpeed.Abort()
@@ -401,7 +401,7 @@ Partial Public Class frmCenter
     End Sub
 
     Private Sub BackgroundWorkerInit_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorkerInit.DoWork
-        CenterInit2()
+        CenterInit()
     End Sub
 
     Sub BackgroundWorkerServerList_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorkerServerList.DoWork

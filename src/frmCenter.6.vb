@@ -120,7 +120,7 @@ Partial Public Class frmCenter
             lblVPN.Enabled = True
         End If
 
-        ' The language buttons call CenterInit2, which reloads VPNMode from the settings file.
+        ' The language buttons call CenterInit, which reloads VPNMode from the settings file.
         ' They stay disabled until the dial ends so the mode cannot change mid-dial.
         pbxus.Enabled = False
         pbxcn.Enabled = False
@@ -154,7 +154,7 @@ Partial Public Class frmCenter
             WriteINI("Account", "ClashMode", "app", setpath)
         End If
     End Sub
-    Sub CenterInit2()
+    Sub CenterInit()
         ' This turns off the cross-thread access check for every control on the form, not only the
         ' ones set here.
         CheckForIllegalCrossThreadCalls = False
@@ -356,7 +356,7 @@ Partial Public Class frmCenter
     ''' previous call. The Static arrays keep the last counters between calls, one slot per
     ''' interface position (indices 0 to 3).
     ''' </summary>
-    Public Sub GetSpeed3()
+    Public Sub GetSpeed()
         Static bytesSent(3) As Long
         Static bytesReceived(3) As Long
         Dim idx As Integer = 0
@@ -436,13 +436,13 @@ Partial Public Class frmCenter
     End Sub
 
     Private Sub pbxus_Click(sender As Object, e As EventArgs) Handles pbxus.Click
-        ' The UI culture is set before _C_UILanguage._Main relabels the form. CenterInit2 then
+        ' The UI culture is set before _C_UILanguage._Main relabels the form. CenterInit then
         ' restores control state from the settings file.
         Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("en-US")
         Call _C_UILanguage._Main(Me)
 
         ChangePanel(pnlHome)
-        Call CenterInit2()
+        Call CenterInit()
         GetGeo()
 
     End Sub
@@ -586,7 +586,7 @@ Partial Public Class frmCenter
         Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("zh")
         Call _C_UILanguage._Main(Me)
         ChangePanel(pnlHome)
-        Call CenterInit2()
+        Call CenterInit()
         GetGeo()
     End Sub
 
@@ -595,7 +595,7 @@ Partial Public Class frmCenter
         Call _C_UILanguage._Main(Me)
 
         ChangePanel(pnlHome)
-        Call CenterInit2()
+        Call CenterInit()
         GetGeo()
     End Sub
 
