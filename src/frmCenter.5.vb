@@ -278,19 +278,19 @@ Partial Public Class frmCenter
         'Cross thread avoid cross thread exception
         Control.CheckForIllegalCrossThreadCalls = False
         Dim GetTCPThread As New Thread(AddressOf CheckLocalPort)
-        Dim hWndPtr As IntPtr
+        Dim textBuffer As IntPtr
         Dim Result As String
         If VPNMode = EnmuVPNModeChoice.IKEv1 Then
             If Process.GetProcessesByName("ipsecc").Length <> 0 Then
                 ' 200 UTF-16 characters.
-                hWndPtr = Marshal.AllocHGlobal(400)
+                textBuffer = Marshal.AllocHGlobal(400)
                 Dim SHANUEPTR As New SHANUEPTR()
                 For Each w As ApiWindow In SHANUEPTR.GetTopLevelWindows()
                     If w.MainWindowTitle = "VPN Connect - elnerex" Then
                         For Each w1 As ApiWindow In SHANUEPTR.GetChildWindows(w.hWnd)
                             If w1.ClassName = "Static" Then
-                                Dim workStr As Integer = CInt(SHANUEPTR.SendMessage(CType(w1.hWnd, IntPtr), &HD, CType(200, IntPtr), hWndPtr))
-                                Result = Marshal.PtrToStringUni(hWndPtr)
+                                SHANUEPTR.SendMessage(w1.hWnd, &HD, CType(200, IntPtr), textBuffer)
+                                Result = Marshal.PtrToStringUni(textBuffer)
                                 If Result = "Disconnected" Then
                                     If VPNStatus <> EnmuVPNStatus.Offline Then
                                         TimerSocks.Interval = 1000
@@ -311,7 +311,7 @@ Partial Public Class frmCenter
                         Next
                     End If
                 Next
-                Marshal.FreeHGlobal(hWndPtr)
+                Marshal.FreeHGlobal(textBuffer)
             Else
                 TimerSocks.Interval = 1000
                 TimerSocks.Stop()

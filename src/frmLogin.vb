@@ -112,8 +112,8 @@ Public Class frmLogin
         '验证用户登陆状态
         AuthReqResult = Nothing
 
-        Dim bs2 As [Byte]() = System.Text.Encoding.GetEncoding(0).GetBytes(tbxPass.Text)
-        Dim Base6412 As String = Convert.ToBase64String(bs2)
+        Dim passBytes As Byte() = Encoding.Default.GetBytes(tbxPass.Text)
+        Dim passBase64 As String = Convert.ToBase64String(passBytes)
 
 
         Dim mywc As New Net.WebClient
@@ -124,7 +124,7 @@ Public Class frmLogin
         If V2RayOnly Then
             AuthReq = APIProtocol & APIURL & "/login.php?user=" & Uri.EscapeDataString(tbxUser.Text) & "&v2=v2"
         Else
-            AuthReq = APIProtocol & APIURL & "/login.php?user=" & Uri.EscapeDataString(tbxUser.Text) & "&pass=" & Uri.EscapeDataString(Base6412)
+            AuthReq = APIProtocol & APIURL & "/login.php?user=" & Uri.EscapeDataString(tbxUser.Text) & "&pass=" & Uri.EscapeDataString(passBase64)
         End If
 
         Try

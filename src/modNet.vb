@@ -131,7 +131,6 @@ Module modNet
     ''' before Start, because the process reads it through -f.
     ''' </summary>
     Public Sub RunClash()
-        Dim rdmstring As String = System.IO.Path.GetTempPath()
         Dim ClashConfig As String
         ' UseAutoRoute picks the split-route template. Otherwise the template that sends all
         ' traffic through the proxy is used.
@@ -283,11 +282,11 @@ Module modNet
         End If
     End Sub
     Public Sub PolipoRun()
-        Dim rdmstring As String = System.IO.Path.GetTempPath()
+        Dim tempPath As String = System.IO.Path.GetTempPath()
         Try
             ' Extraction errors are ignored, so an existing copy in the temp folder is used as it
             ' stands.
-            UncompressFile(rdmstring & "\ss_polipo.exe", My.Resources.polipo_exe)
+            UncompressFile(tempPath & "\ss_polipo.exe", My.Resources.polipo_exe)
         Catch ex As Exception
         End Try
 
@@ -312,10 +311,10 @@ Module modNet
         configpolipo = configpolipo.Replace("__SOCKS_PORT__", "1080")
         configpolipo = configpolipo.Replace("__POLIPO_BIND_PORT__", "8123")
         configpolipo = configpolipo.Replace("__POLIPO_BIND_IP__", "127.0.0.1")
-        ByteArrayToFile(rdmstring & "\polipo.conf", Encoding.UTF8.GetBytes(configpolipo))
+        ByteArrayToFile(tempPath & "\polipo.conf", Encoding.UTF8.GetBytes(configpolipo))
         PolipoProcess = New Process()
-        PolipoProcess.StartInfo.FileName = rdmstring & "\ss_polipo.exe"
-        PolipoProcess.StartInfo.Arguments = " -c " & """" & rdmstring & "\polipo.conf" & """"
+        PolipoProcess.StartInfo.FileName = tempPath & "\ss_polipo.exe"
+        PolipoProcess.StartInfo.Arguments = " -c " & """" & tempPath & "\polipo.conf" & """"
         PolipoProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
         PolipoProcess.StartInfo.UseShellExecute = True
         PolipoProcess.StartInfo.CreateNoWindow = True
