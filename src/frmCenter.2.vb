@@ -9,7 +9,6 @@ Imports System.Runtime.InteropServices
 Imports System.Net.NetworkInformation
 Imports System.Security.Cryptography
 Imports System.Security.Cryptography.X509Certificates
-Imports WriteINI
 Imports LitJson
 Imports System.Net.Sockets
 Imports DotRas

@@ -384,7 +384,7 @@ Partial Public Class frmCenter
                 If flagPath.StartsWith(flagDir, StringComparison.OrdinalIgnoreCase) Then
                     If Not File.Exists(flagPath) Then
                         Dim flagClient As New WebClient()
-                        Dim flagUrl As Object = "http://www.netcheck.example/flag/" & flagCode & ".gif"
+                        Dim flagUrl As String = "http://www.netcheck.example/flag/" & flagCode & ".gif"
                         flagClient.DownloadFile(flagUrl, flagPath)
                     End If
                     pbxFlag.Image = System.Drawing.Image.FromStream(New MemoryStream(File.ReadAllBytes(flagPath)))

@@ -219,7 +219,7 @@ Partial Public Class frmCenter
         Try
             UseDNS = GetINI("Account", "UseDNS", "", setpath)
         Catch ex As Exception
-            UseDNS = CStr(0)
+            UseDNS = "0"
         End Try
 
         '*          Special prefence

@@ -8,7 +8,7 @@ Public Class frmRoute
         If Not IsNumeric(tbxNetmask.Text) OrElse CDec(tbxNetmask.Text) > 30 Then
             MessageBox.Show("掩码错误")
         Else
-            If lbxMyRoute.SelectedIndex = "-1" Then
+            If lbxMyRoute.SelectedIndex = -1 Then
                 lbxMyRoute.Items.Insert(lbxMyRoute.Items.Count, tbxSubnet.Text & "/" & tbxNetmask.Text)
             Else
                 ' The selected entry is replaced in place.
@@ -33,14 +33,12 @@ Public Class frmRoute
     Private Sub read()
         Dim myline As String
         Dim srMylineZone As New IO.StreamReader(Application.StartupPath & "\data\my.zone", True)
-        Dim fileLineNum As Integer
         ' The loop reads once before checking EndOfStream, so an empty file yields Nothing, which
         ' is skipped.
         Do
             myline = srMylineZone.ReadLine
             If Not myline Is Nothing Then
                 lbxMyRoute.Items.Add(myline)
-                fileLineNum += 1
             End If
         Loop Until srMylineZone.EndOfStream
         srMylineZone.Close()
@@ -48,7 +46,7 @@ Public Class frmRoute
     End Sub
 
     Private Sub btnRemove_Click(sender As Object, e As EventArgs) Handles btnRemove.Click
-        If lbxMyRoute.SelectedIndex <> "-1" Then
+        If lbxMyRoute.SelectedIndex <> -1 Then
             lbxMyRoute.Items.RemoveAt(lbxMyRoute.SelectedIndex)
         End If
     End Sub

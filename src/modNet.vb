@@ -1,5 +1,4 @@
 Option Compare Text
-Imports LoadingProgress
 Imports System.Net.NetworkInformation
 Imports DotRas
 Imports System.Threading
@@ -371,7 +370,7 @@ Module modNet
     Public Sub EnableProxy()
         Dim osver As Integer
         osver = Environment.OSVersion.Version.Major
-        Dim proxyrun As Object = New Process()
+        Dim proxyrun As New Process()
         ' Major version 6 uses the amd64/386 helper with "on host port". Every other version uses
         ' sysproxy.exe in global mode. There, the bypass list skips localhost, 127.*, 10.*,
         ' 172.16–172.31 and 192.168.*.
@@ -395,7 +394,7 @@ Module modNet
     Public Sub ResetProxy()
         Dim osver As Integer
         osver = Environment.OSVersion.Version.Major
-        Dim proxyrun As Object = New Process()
+        Dim proxyrun As New Process()
         ' Mirrors EnableProxy: the same helper is chosen per OS version, so on and off stay
         ' paired.
         If osver = 6 Then
@@ -540,7 +539,7 @@ Module modNet
                 result = (bytes / KB).ToString("0.00") & " KB"
         End Select
 
-        Return result.ToString
+        Return result
     End Function
     ''' <summary>
     ''' Each case sets the top Num bits of the mask. For example, 20 = 8+8+4, which gives
