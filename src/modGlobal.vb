@@ -69,9 +69,9 @@ Module modGlobal
     ''' IsP2P ends True if any one of them is running.
     ''' </summary>
     Public Sub CheckP2P()
-        Dim BitTorrent() As Process = Process.GetProcessesByName("Thunder")
+        Dim Thunder() As Process = Process.GetProcessesByName("Thunder")
         Dim BitComet() As Process = Process.GetProcessesByName("Bitcomet")
-        Dim Torrent6() As Process = Process.GetProcessesByName("BitTorrent")
+        Dim BitTorrent() As Process = Process.GetProcessesByName("BitTorrent")
         Dim uTorrent() As Process = Process.GetProcessesByName("uTorrent")
         Dim qbittorrent() As Process = Process.GetProcessesByName("qbittorrent")
         Dim Bitspirit() As Process = Process.GetProcessesByName("BitSpirit")
@@ -82,7 +82,7 @@ Module modGlobal
         ' been closed.
         IsP2P = False
 
-        If BitTorrent.Length <> 0 Then
+        If Thunder.Length <> 0 Then
             MessageBox.Show("请关闭迅雷，再登录", "错误")
             IsP2P = True
         End If
@@ -97,7 +97,7 @@ Module modGlobal
             IsP2P = True
         End If
 
-        If Torrent6.Length <> 0 Then
+        If BitTorrent.Length <> 0 Then
             MessageBox.Show("请关闭BitTorrent，再登录", "错误")
             IsP2P = True
         End If
